@@ -142,9 +142,10 @@ Public Class Form1
     End Sub
 
     Private Sub btnRemoveFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveFiles.Click
-        ' Always removes item 0 because each removal shrinks SelectedItems.
+        ' Always removes the last selected item, so the selected ones before it keep their index
+        ' (Mono does not shift the remaining selection when an item is removed).
         Do While lstInFiles.SelectedItems.Count > 0
-            lstInFiles.Items.Remove(lstInFiles.SelectedItems(0))
+            lstInFiles.Items.RemoveAt(lstInFiles.SelectedIndices(lstInFiles.SelectedIndices.Count - 1))
         Loop
         If lstInFiles.Items.Count <= 0 Then btnProcess.Enabled = False
     End Sub
