@@ -98,31 +98,37 @@ Public Class Form1
         ' With ASCII encoding, any non-ASCII character is written as '?'.
         Dim swtr As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(txtOutFile.Text, False, System.Text.Encoding.ASCII)
         Dim c1, c2 As Integer
-        For Each infile As String In lstInFiles.Items
-            logit("Open: " & infile, False)
-            srdr = My.Computer.FileSystem.OpenTextFileReader(infile)
-            ' Each file's first line is read and discarded.
-            ss = srdr.ReadLine() 'get rid of field names
-            ' The field count comes from the header of the first file only. Rows in later files
-            ' must match it or they are dropped.
-            If fcnt = -1 Then
-                fcnt = GetFieldCount(ss)
-            End If
-            c1 = 0
-            c2 = 0
-            Do Until srdr.EndOfStream
-                ss = srdr.ReadLine()
-                c1 += 1
-                s = csv2Matlab(ss, fcnt)
-                If s.Length > 0 Then
-                    swtr.WriteLine(s)
-                    c2 += 1
-                End If
-            Loop
-            srdr.Close()
-            logit("  Closed, " & c2.ToString & "/" & c1.ToString & " lines written")
-        Next
-        swtr.Close()
+        Try
+            For Each infile As String In lstInFiles.Items
+                logit("Open: " & infile, False)
+                srdr = My.Computer.FileSystem.OpenTextFileReader(infile)
+                Try
+                    ' Each file's first line is read and discarded.
+                    ss = srdr.ReadLine() 'get rid of field names
+                    ' The field count comes from the header of the first file only. Rows in later files
+                    ' must match it or they are dropped.
+                    If fcnt = -1 Then
+                        fcnt = GetFieldCount(ss)
+                    End If
+                    c1 = 0
+                    c2 = 0
+                    Do Until srdr.EndOfStream
+                        ss = srdr.ReadLine()
+                        c1 += 1
+                        s = csv2Matlab(ss, fcnt)
+                        If s.Length > 0 Then
+                            swtr.WriteLine(s)
+                            c2 += 1
+                        End If
+                    Loop
+                Finally
+                    srdr.Close()
+                End Try
+                logit("  Closed, " & c2.ToString & "/" & c1.ToString & " lines written")
+            Next
+        Finally
+            swtr.Close()
+        End Try
         logit("Done.")
     End Sub
 
