@@ -97,7 +97,7 @@ Public Class Form1
         Dim srdr As System.IO.StreamReader
         ' With ASCII encoding, any non-ASCII character is written as '?'.
         Dim swtr As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(txtOutFile.Text, False, System.Text.Encoding.ASCII)
-        Dim c1, c2 As Integer
+        Dim linesRead, linesWritten As Integer
         Try
             For Each infile As String In lstInFiles.Items
                 logit("Open: " & infile, False)
@@ -110,21 +110,21 @@ Public Class Form1
                     If fcnt = -1 Then
                         fcnt = GetFieldCount(ss)
                     End If
-                    c1 = 0
-                    c2 = 0
+                    linesRead = 0
+                    linesWritten = 0
                     Do Until srdr.EndOfStream
                         ss = srdr.ReadLine()
-                        c1 += 1
+                        linesRead += 1
                         s = csv2Matlab(ss, fcnt)
                         If s.Length > 0 Then
                             swtr.WriteLine(s)
-                            c2 += 1
+                            linesWritten += 1
                         End If
                     Loop
                 Finally
                     srdr.Close()
                 End Try
-                logit("  Closed, " & c2.ToString & "/" & c1.ToString & " lines written")
+                logit("  Closed, " & linesWritten.ToString & "/" & linesRead.ToString & " lines written")
             Next
         Finally
             swtr.Close()
