@@ -25,7 +25,6 @@ Public Class Form1
     Private Function csv2Matlab(ByVal s As String, ByVal fieldcount As Integer) As String
         Dim fields() As String
         Dim i As Integer
-        Dim ss As String
         fields = Split(s, ",")
         ' A line with a different field count returns an empty string, and the caller skips it
         ' without writing.
@@ -41,8 +40,7 @@ Public Class Form1
                 fields(i) = "NaN"
             End If
         Next
-        ss = Join(fields, vbTab)
-        Return ss
+        Return Join(fields, vbTab)
     End Function
 
     ''' <summary>
